@@ -40,8 +40,7 @@ System.Text.Encoding.GetEncoding("shift_jis"))
         Dim sr As New System.IO.StreamReader(InFile.Text,
 System.Text.Encoding.GetEncoding("shift_jis"))
         Dim whole As String = sr.ReadToEnd()                             ' ファイル全体を読み込む
-        ' Splits on LF only, so with CRLF input a CR stays at the end of each line.
-        Dim line As String() = whole.Split(New Char() {vbLf})            ' 改行で分割する
+        Dim line As String() = whole.Replace(vbCrLf, vbLf).Split(New Char() {vbLf})            ' 改行で分割する
         Dim i As Integer
         sr.Close()
         ' One element means no LF at all; a header plus newline passes and yields a header-only
