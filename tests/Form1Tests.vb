@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports System.Text
-Imports Microsoft.VisualBasic.FileIO
-
 ' Drives Form1 as a user would: its buttons are pressed, and a timer answers the modal window
 ' (file dialog or message box) that a press opens.
 Public Class Form1Tests
