@@ -118,14 +118,14 @@ Public Class Form1Tests
     Public Sub ConvertRefusesWhatItCannotRead()
         Dim held As String = Path.Combine(folder, "held.csv")
         File.WriteAllText(held, "mail,name" & vbLf & "a,b,c,d,e,f,g,h,i,j,k,l,m,n" & vbLf, ShiftJis)
-        Dim headerOnly As String = Path.Combine(folder, "header.csv")
-        File.WriteAllText(headerOnly, "mail,name,company", ShiftJis)
+        Dim noLineFeed As String = Path.Combine(folder, "nolf.csv")
+        File.WriteAllText(noLineFeed, "mail,name,company", ShiftJis)
         Using form As New WindowsApplication1.Form1(), lock As New FileStream(held, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
             form.Show()
             Assert.Equal("読み込みファイルが指定されていません。", Convert(form, ""))
             Assert.Equal("読み込みファイルが存在していません。", Convert(form, Path.Combine(folder, "none.csv")))
             Assert.Equal("読み込みファイルが開かれています。", Convert(form, held))
-            Assert.Equal("読み込みファイルにデータが１件もありません。", Convert(form, headerOnly))
+            Assert.Equal("読み込みファイルにデータが１件もありません。", Convert(form, noLineFeed))
         End Using
         Assert.Empty(Directory.GetFiles(folder, "*_out.csv"))
     End Sub
