@@ -93,9 +93,12 @@ System.Text.Encoding.GetEncoding("shift_jis"))
                 End If
             Next
             data = data2.Split(New Char() {","})
+            If data.Length < 14 Then
+                ReDim Preserve data(13)
+            End If
 
-            ' Each input row must give at least 14 fields, data(0) to data(13), or this line
-            ' throws. Values are placed by column position in head, so both must change together.
+            ' A row with fewer than 14 fields gets empty ones up to data(13). Values are placed by
+            ' column position in head, so both must change together.
             Dim str As String = """""," + """""," + """""," + """" + data(1) + """" + ",," + """" + data(2) + """" + "," + """" + data(3) + """" + "," + """" + data(4) + """" + ",," + """" + data(10) + """" + ",,,,,,," + """" + data(9) + """" + ",,,,,,,,,,,,,," + """" + data(8) + """" + "," + """" + data(7) + """" + ",,,,,," + """" + data(5) + """" + ",,," + """" + data(6) + """" + ",,,,,,,,,," + """" + """," + """" + """,," + """" + """,,,,," + """" + data(12) + """" + ",,,,,,," + """" + """," + """" + "00/0/0" + """" + ",," + """" + """," + ",,,,,," + """" + """" + ",""職業"",,""指定なし"","
             str = str + """" + data(11) + """" + "," + """" + data(0) + """" + ",""SMTP"",""" + data(1) + "(" + data(0) + ")""" + ",,,,,,,,,""標準""" + ",,""" + data(13) + """" + ",""標準"""
             ' Restores the protected commas; a literal "$%&" in the input also becomes a comma.

@@ -85,7 +85,7 @@ Public Class Form1Tests
         Dim csv As String = Path.Combine(folder, "book.csv")
         File.WriteAllText(csv, "mail,name,company,dept,title,home,mobile,work,fax,homeaddr,workaddr,birthday,memo,kana" & vbCrLf &
                           "taro@example.jp,山田 太郎,""株式会社,山田"",営業,課長,03-1,090-1,03-2,03-3,東京都,大阪府,1980/1/2,友人,やまだ" & vbCrLf &
-                          "hana@example.jp,佐藤 花子,佐藤商店,総務,,,,,,,,,,さとう" & vbCrLf, ShiftJis)
+                          "hana@example.jp,佐藤 花子,佐藤商店" & vbCrLf, ShiftJis)
         Dim message As String
         Using form As New WindowsApplication1.Form1()
             form.Show()
