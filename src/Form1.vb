@@ -57,42 +57,42 @@ System.Text.Encoding.GetEncoding("shift_jis"))
         Dim sw As New System.IO.StreamWriter(OutFile, False, System.Text.Encoding.GetEncoding("shift_jis"))
         sw.WriteLine(head)
 
-        Dim data1 As Integer
-        Dim data2 As String
-        Dim cot As Boolean
+        Dim position As Integer
+        Dim unquoted As String
+        Dim inQuote As Boolean
         Dim data As String()
 
-        data2 = ""
-        cot = False
+        unquoted = ""
+        inQuote = False
         ' Row 0 is the header and is skipped. The first empty line ends the loop, so a trailing
         ' newline is harmless but rows after a blank line are dropped.
         For i = 1 To line.Length - 1
             If String.IsNullOrEmpty(line(i)) = True Then
                 Exit For
             End If
-            data2 = ""
-            cot = False
+            unquoted = ""
+            inQuote = False
             ' Drops double quotes and turns commas inside a quoted field into "$%&", so the split
             ' below cuts only at field separators. Example: "a,b",c becomes a$%&b,c and splits
             ' into two fields. A doubled quote inside a field toggles twice and vanishes.
-            For data1 = 1 To line(i).Length
-                If cot = False Then
-                    If line(i).Substring(data1 - 1, 1) = Chr(34) Then
-                        cot = True
+            For position = 1 To line(i).Length
+                If inQuote = False Then
+                    If line(i).Substring(position - 1, 1) = Chr(34) Then
+                        inQuote = True
                     Else
-                        data2 = data2 + line(i).Substring(data1 - 1, 1)
+                        unquoted = unquoted + line(i).Substring(position - 1, 1)
                     End If
-                ElseIf cot = True Then
-                    If line(i).Substring(data1 - 1, 1) = Chr(34) Then
-                        cot = False
-                    ElseIf line(i).Substring(data1 - 1, 1) = "," Then
-                        data2 = data2 + "$%&"
+                ElseIf inQuote = True Then
+                    If line(i).Substring(position - 1, 1) = Chr(34) Then
+                        inQuote = False
+                    ElseIf line(i).Substring(position - 1, 1) = "," Then
+                        unquoted = unquoted + "$%&"
                     Else
-                        data2 = data2 + line(i).Substring(data1 - 1, 1)
+                        unquoted = unquoted + line(i).Substring(position - 1, 1)
                     End If
                 End If
             Next
-            data = data2.Split(New Char() {","})
+            data = unquoted.Split(New Char() {","})
             If data.Length < 14 Then
                 ReDim Preserve data(13)
             End If
