@@ -77,13 +77,13 @@ System.Text.Encoding.GetEncoding("shift_jis"))
             ' into two fields. A doubled quote inside a field toggles twice and vanishes.
             For position = 1 To line(i).Length
                 If inQuote = False Then
-                    If line(i).Substring(position - 1, 1) = Chr(34) Then
+                    If line(i).Substring(position - 1, 1) = ControlChars.Quote Then
                         inQuote = True
                     Else
                         unquoted = unquoted + line(i).Substring(position - 1, 1)
                     End If
                 ElseIf inQuote = True Then
-                    If line(i).Substring(position - 1, 1) = Chr(34) Then
+                    If line(i).Substring(position - 1, 1) = ControlChars.Quote Then
                         inQuote = False
                     ElseIf line(i).Substring(position - 1, 1) = "," Then
                         unquoted = unquoted + "$%&"
