@@ -1,5 +1,3 @@
-Imports System
-
 Public Class Form1
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         ' 変換対象のCSVのファイルを選択する
